@@ -7,8 +7,9 @@ Public Class SamlPageTests
 
     Private Shared ReadOnly client As New HttpClient(New HttpClientHandler() With {.AllowAutoRedirect = False})
 
+    Private Shared ReadOnly config As XDocument = XDocument.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../src/web.config"))
+
     Private Shared Function Setting(ByVal name As String) As String
-        Dim config As XDocument = XDocument.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../src/web.config"))
         Return config...<add>.First(Function(add) add.@key = name).@value
     End Function
 
